@@ -131,7 +131,7 @@ Public Class frm_Norrefen
 
 
     'Erreur n'existe pas le textbox dans le combobox
-    Private Sub cbx_NomBases_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbx_NomBases.TextChanged
+    Private Sub cbx_NomBases_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbx_NomBases.TextChanged, cbx_NomBases.SelectedIndexChanged
         If cbx_NomBases.Text = "" Then
             lbl_erreur.Text = "Le nom de la base de données est obligatoire"
         Else
@@ -151,7 +151,7 @@ Public Class frm_Norrefen
 
                             ' Custom format (-F c) is the format pg_restore reads back; the
                             ' database name goes last as the positional argument.
-                            commande = String.Concat("pg_dump -i -h ", Trim(tbx_AdresseIp.Text), " -p ", Trim(dbPort), " -U ", Trim(dbUser), " -F c -f ", ArgumentQuote(Trim(tbx_Fichier.Text)))
+                            commande = String.Concat("pg_dump -h ", Trim(tbx_AdresseIp.Text), " -p ", Trim(dbPort), " -U ", Trim(dbUser), " -F c -f ", ArgumentQuote(Trim(tbx_Fichier.Text)))
                             commande = commande + " " + ArgumentQuote(Trim(cbx_NomBases.Text))
                             lbl_erreur.Text = commande
                             ' Waits at most 50 seconds (20 for createdb) and blocks the form
@@ -168,7 +168,7 @@ Public Class frm_Norrefen
                             commande = String.Concat("createdb -h ", Trim(tbx_AdresseIp.Text), " -p ", Trim(dbPort), " -U ", Trim(dbUser), " -O ", Trim(dbUser), " -E UTF8 ", ArgumentQuote(Trim(cbx_NomBases.Text)))
                             lbl_erreur.Text = commande
                             Shell(commande, AppWinStyle.NormalFocus, True, 20000)
-                            commande = String.Concat("pg_restore.exe -h ", Trim(tbx_AdresseIp.Text), " -p ", Trim(dbPort), " -U ", Trim(dbUser), " -d ", ArgumentQuote(Trim(cbx_NomBases.Text)), " -v ", ArgumentQuote(Trim(tbx_Fichier.Text)))
+                            commande = String.Concat("pg_restore -h ", Trim(tbx_AdresseIp.Text), " -p ", Trim(dbPort), " -U ", Trim(dbUser), " -d ", ArgumentQuote(Trim(cbx_NomBases.Text)), " -v ", ArgumentQuote(Trim(tbx_Fichier.Text)))
                             lbl_erreur.Text = commande
                             Shell(commande, AppWinStyle.NormalFocus, True, 50000)
                             lbl_erreur.Text = "La restauration de la base " + cbx_NomBases.Text + " est terminée, mais vérifiez quand même."
