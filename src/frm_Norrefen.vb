@@ -114,8 +114,10 @@ Public Class frm_Norrefen
             lbl_erreur.Text = ""
             adresseOk = True
             lecturePgpass()
-            rechercheDbUser()
-            rechercherBase()
+            If tab IsNot Nothing Then
+                rechercheDbUser()
+                rechercherBase()
+            End If
         End If
     End Sub
 
@@ -200,16 +202,21 @@ Public Class frm_Norrefen
         ' A relative path is resolved against the current working directory, not the program's
         ' folder.
         Dim NomCompletFichier As String = Path.GetFullPath(nomFichier)
+        tab = Nothing
+        If Not File.Exists(NomCompletFichier) Then
+            lbl_erreur.Text = "Le fichier " & NomCompletFichier & " est introuvable"
+            Exit Sub
+        End If
         strStream = New StreamReader(NomCompletFichier)
         strLine = ""
 
         'Lire le contenu de la première ligne dans le buffer
         strLine = strStream.ReadLine
         'Lecture des enregistrements du fichier
-        While strLine IsNot Nothing
-            ' Lines starting with "*" or with the address are kept, and each match overwrites tab,
-            ' so the last matching line wins.
-            If strLine.StartsWith("*") Or strLine.StartsWith(Trim(tbx_AdresseIp.Text)) Then
+        While strLine IsNot Nothing And tab Is Nothing
+            ' The first line whose host is "*" or the address, with its five fields, is kept, as
+            ' libpq does.
+            If (strLine.StartsWith("*") Or strLine.StartsWith(Trim(tbx_AdresseIp.Text) & ":")) And strLine.Split(":").Length >= 5 Then
                 lbl_erreur.Text = strLine
                 ' pgpass lines are host:port:database:user:password, so tab holds fields 0 to 4.
                 tab = strLine.Split(":")
@@ -218,6 +225,9 @@ Public Class frm_Norrefen
         End While
         'fermeture du flux
         strStream.Close()
+        If tab Is Nothing Then
+            lbl_erreur.Text = "Aucune ligne pour l'adresse " & Trim(tbx_AdresseIp.Text) & " dans le fichier " & NomCompletFichier
+        End If
     End Sub
 
     'On recherche dans le fichier pgpass.conf le DBuser, le mot de passe ainsi que le port
@@ -237,7 +247,7 @@ Public Class frm_Norrefen
             End If
             compteur = compteur + 1
         Loop
-        lbl_erreur.Text = dbUser & " " & dbPassword & " " & dbPort
+        lbl_erreur.Text = dbUser & " " & dbPort
     End Sub
 
     'Recherche les bases de données sur le serveur
@@ -248,8 +258,9 @@ Public Class frm_Norrefen
         connexion = New NpgsqlConnection(chaineconnexion)
         Try
             connexion.Open()
-        Catch
-            lbl_erreur.Text = "Problème à la connexion au SGBDR : " & chaineconnexion
+        Catch ex As Exception
+            lbl_erreur.Text = "Problème à la connexion au SGBDR : " & ex.Message
+            Exit Sub
         End Try
 
         commandeSql = New NpgsqlCommand("select datname from pg_database", connexion)
@@ -261,8 +272,8 @@ Public Class frm_Norrefen
                     cbx_NomBases.Items.Add(reader.GetValue(0))
                 End If
             End While
-        Catch
-            lbl_erreur.Text = "Problème de lecture des données dans le SGBDR " & chaineconnexion
+        Catch ex As Exception
+            lbl_erreur.Text = "Problème de lecture des données dans le SGBDR : " & ex.Message
         End Try
         connexion.Close()
     End Sub

@@ -32,6 +32,14 @@ Public Class TestsNorrefen
         executerSql(nom, "create table client (nom text); insert into client values ('Alice'), ('Bruno'), ('Chloé')")
     End Sub
 
+    'Écrit un pgpass.conf dans un dossier à part, qui devient le dossier courant
+    Private Sub ecrirePgpass(ByVal ParamArray lignes() As String)
+        Dim dossier As String = Path.Combine(Path.GetTempPath(), "norrefen pgpass")
+        Directory.CreateDirectory(dossier)
+        File.WriteAllLines(Path.Combine(dossier, "pgpass.conf"), lignes)
+        Directory.SetCurrentDirectory(dossier)
+    End Sub
+
     Private Sub connecter()
         fenetre.tbx_AdresseIp.Text = "127.0.0.1"
         fenetre.btn_connecter.PerformClick()
@@ -42,11 +50,37 @@ Public Class TestsNorrefen
         creerBase("norrefen_liste")
         connecter()
         connecter()
+        Assert.Equal(champsPgpass(3) & " " & champsPgpass(1), fenetre.lbl_erreur.Text)
         Dim bases = fenetre.cbx_NomBases.Items.Cast(Of String)().ToList()
         Assert.Equal(1, bases.Where(Function(b) b = "norrefen_liste").Count())
         Assert.DoesNotContain("postgres", bases)
         Assert.DoesNotContain("template0", bases)
         Assert.DoesNotContain("template1", bases)
+    End Sub
+
+    <Fact>
+    Public Sub pgpassPremiereLigneDeLAdresseGagne()
+        ecrirePgpass("127.0.0.12:" & champsPgpass(1) & ":*:inconnu:autre_mdp", String.Join(":", champsPgpass), "*:" & champsPgpass(1) & ":*:inconnu:autre_mdp")
+        connecter()
+        Assert.Equal(champsPgpass(3) & " " & champsPgpass(1), fenetre.lbl_erreur.Text)
+    End Sub
+
+    <Fact>
+    Public Sub pgpassAbsentOuSansLigneSansPlantage()
+        ecrirePgpass("127.0.0.1:" & champsPgpass(1), "127.0.0.2:" & champsPgpass(1) & ":*:inconnu:autre_mdp")
+        connecter()
+        Assert.StartsWith("Aucune ligne pour l'adresse 127.0.0.1", fenetre.lbl_erreur.Text)
+        File.Delete("pgpass.conf")
+        connecter()
+        Assert.EndsWith("est introuvable", fenetre.lbl_erreur.Text)
+        Assert.Empty(fenetre.cbx_NomBases.Items)
+    End Sub
+
+    <Fact>
+    Public Sub motDePasseJamaisAffiche()
+        ecrirePgpass("127.0.0.1:" & champsPgpass(1) & ":*:" & champsPgpass(3) & ":mauvais_mdp")
+        connecter()
+        Assert.DoesNotContain("mauvais_mdp", fenetre.lbl_erreur.Text)
     End Sub
 
     <Fact>
