@@ -208,7 +208,6 @@ Public Class frm_Norrefen
             Exit Sub
         End If
         strStream = New StreamReader(NomCompletFichier)
-        strLine = ""
 
         'Lire le contenu de la première ligne dans le buffer
         strLine = strStream.ReadLine
